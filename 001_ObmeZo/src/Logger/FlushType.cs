@@ -1,0 +1,4 @@
+namespace ObmeZo.Logger
+{
+    public enum FlushType { AutoClose, AutoFlush, Manual }
+}

@@ -1,0 +1,4 @@
+namespace ObmeZo.Logger
+{
+  public enum LogLevel { Debug, Data, Info, Warning, Error, Fatal }
+}
