@@ -7,7 +7,7 @@ using System.Threading;
 using System.Reflection;
 
 using Elvetia.SDK.Client;
-using Elvetia.SDK.Objects.Enums;
+using static Elvetia.SDK.Objects.Enums;
 using Elvetia.SDK.Objects;
 using Microsoft.Win32;
 using ObmeZo.Logger;
@@ -285,7 +285,7 @@ namespace ObmeZo {
                             tranInfo.TransactionDateTime == Convert.ToDateTime(cIssueDate) &&
                             lAttempts > 0)
                         {
-                            TextLogger.Log(LogLevel.Warn, "The gift certificate {0} already exists in Elvetia, but matches. Updating ObmeZo records.", cGiftId);
+                            TextLogger.Log(LogLevel.Warning, "The gift certificate {0} already exists in Elvetia, but matches. Updating ObmeZo records.", cGiftId);
                             cPostLog = apiXmlHeader; ;
                             cPostLog += "<Action>AddGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
@@ -294,7 +294,7 @@ namespace ObmeZo {
                             mPost = new HttpPost(iniApi, cPostLog);
                         }
                         else {
-                            TextLogger.Log(LogLevel.Warn, "The gift certificate {0} already exists in Elvetia. Nothing to do.", cGiftId);
+                            TextLogger.Log(LogLevel.Warning, "The gift certificate {0} already exists in Elvetia. Nothing to do.", cGiftId);
                             cPostLog = apiXmlHeader; ;
                             cPostLog += "<Action>DuplicateGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
@@ -517,7 +517,7 @@ namespace ObmeZo {
                 iniLogLevel = logLevel;
             }
             catch {
-                TextLogger.Log(LogLevel.Warn, "The {0} value Settings.LogLevel is missing or invalid. The default value of {1} will be used.", _iniFileName, iniLogLevel);
+                TextLogger.Log(LogLevel.Warning, "The {0} value Settings.LogLevel is missing or invalid. The default value of {1} will be used.", _iniFileName, iniLogLevel);
             }
             TextLogger.LogLevel = iniLogLevel;
             LogIniValue("Settings", "LogLevel", iniLogLevel);
@@ -537,7 +537,7 @@ namespace ObmeZo {
                 iniLogNoActivity = rLogNoActivity;
             }
             catch {
-                TextLogger.Log(LogLevel.Warn, "The {0} value Settings.LogNoActivity is missing or invalid. The default value of {1} will be used.", _iniFileName, iniLogNoActivity);
+                TextLogger.Log(LogLevel.Warning, "The {0} value Settings.LogNoActivity is missing or invalid. The default value of {1} will be used.", _iniFileName, iniLogNoActivity);
             }
             LogIniValue("Settings", "LogNoActivity", iniLogNoActivity);
 
@@ -654,7 +654,7 @@ namespace ObmeZo {
             }
             if (field == "" && Default != null) {
                 field = Default;
-                TextLogger.Log(LogLevel.Warn, "The {0} value {1}.{2} is missing. The default value of {3} will be used.", ini.FileName, section, value, field);
+                TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing. The default value of {3} will be used.", ini.FileName, section, value, field);
             }
             LogIniValue(section, value, field);
             return true;
@@ -686,7 +686,7 @@ namespace ObmeZo {
                 }
                 else {
                     field = (int)Default;
-                    TextLogger.Log(LogLevel.Warn, "The {0} value {1}.{2} is missing or invalid. The default value of {3} will be used.", ini.FileName, section, value, field);
+                    TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing or invalid. The default value of {3} will be used.", ini.FileName, section, value, field);
                 }
             }
             LogIniValue(section, value, field);

@@ -7,8 +7,6 @@ Imports System.Data.SqlTypes
 ''' The GUIDs in these attributes fix the COM identity of the class. Changing any of them makes
 ''' existing COM clients see a different class, interface or event source.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("2AF8D8EB-F7D2-4e04-858F-BFF1D6391816")> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass("2AF8D8EB-F7D2-4e04-858F-BFF1D6391816", "1B63D634-C9FB-4791-81C1-D8AEA8AB3A4D", "80838679-9924-4006-9EF0-BA4C055EB768")> _
 Public Class AccountPayment
        Inherits Objects.BaseObject
@@ -74,10 +72,10 @@ Public Class AccountPayment
 
            ' Columns are read by name, so a missing column throws. A DBNull value also throws on
            ' conversion instead of giving a default.
-           clientIdValue = CType(row.Item(Calvivik.StringTable.Decode("ᓒᓌᓕᓒᓎᓗᓝᓒᓍ")), Integer)
-           PayAmountValue = CType(row.Item(Calvivik.StringTable.Decode("ᓗᒹᓊᓢᒪᓖᓘᓞᓗᓝ")), Decimal)
+           clientIdValue = CType(row.Item(StringTable.Decode("ᓒᓌᓕᓒᓎᓗᓝᓒᓍ")), Integer)
+           PayAmountValue = CType(row.Item(StringTable.Decode("ᓗᒹᓊᓢᒪᓖᓘᓞᓗᓝ")), Decimal)
            ' Surrounding spaces are trimmed on load, so Populate writes the trimmed text back.
-           notesValue = CType(row.Item(Calvivik.StringTable.Decode("ᓖᒲᓗᓟᒷᓘᓝᓎ")), String).Trim
+           notesValue = CType(row.Item(StringTable.Decode("ᓖᒲᓗᓟᒷᓘᓝᓎ")), String).Trim
 
            ' Base fields are read last. If a column above fails, the base fields keep their
            ' earlier values.
@@ -93,9 +91,9 @@ Public Class AccountPayment
 
            ' These column names must match the ones in Load, or a load and save round trip moves
            ' values between columns.
-           row.Item(Calvivik.StringTable.Decode("ᓒᓌᓕᓒᓎᓗᓝᓒᓍ")) = Me.ClientId
-           row.Item(Calvivik.StringTable.Decode("ᓗᒹᓊᓢᒪᓖᓘᓞᓗᓝ")) = Me.PayAmount
-           row.Item(Calvivik.StringTable.Decode("ᓖᒲᓗᓟᒷᓘᓝᓎ")) = Me.Notes
+           row.Item(StringTable.Decode("ᓒᓌᓕᓒᓎᓗᓝᓒᓍ")) = Me.ClientId
+           row.Item(StringTable.Decode("ᓗᒹᓊᓢᒪᓖᓘᓞᓗᓝ")) = Me.PayAmount
+           row.Item(StringTable.Decode("ᓖᒲᓗᓟᒷᓘᓝᓎ")) = Me.Notes
 
            MyBase.Populate(row)
 

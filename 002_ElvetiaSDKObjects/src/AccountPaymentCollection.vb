@@ -9,8 +9,6 @@ Imports Microsoft.VisualBasic
 ''' This is a typed list of AccountPayment objects over CollectionBase, exposed to COM under its
 ''' own GUIDs.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("F75AB5BA-EE66-4c85-B5B2-787681406072")> _
- <System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass("F75AB5BA-EE66-4c85-B5B2-787681406072", "69FE51F6-9E30-4fcd-86BA-A63095936E1E", "0DA13411-8133-4680-BA42-AA19F0474D06")> Public Class AccountPaymentCollection
     Inherits System.Collections.CollectionBase
 
@@ -60,7 +58,7 @@ Imports Microsoft.VisualBasic
         If index > Count - 1 Or index < 0 Then
             ' With three items, valid indexes are 0 to 2. An index of 3 or -1 throws here and
             ' never reaches RemoveAt.
-            Throw New System.ApplicationException(Calvivik.StringTable.Decode("ᒲᓗᓍᓎᓡᒉᓗᓘᓝᒉᓟᓊᓕᓒᓍᒊ"))
+            Throw New System.ApplicationException(StringTable.Decode("ᒲᓗᓍᓎᓡᒉᓗᓘᓝᒉᓟᓊᓕᓒᓍᒊ"))
         Else
             List.RemoveAt(index)
         End If

@@ -7,8 +7,6 @@ Imports System.Data.SqlTypes
 ''' The GUIDs in these attributes fix the COM identity of the class. ClassId, InterfaceId and
 ''' EventsId below must match them.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("6F961B3C-D7F8-431b-9505-06DF59F808E8")> _
-<System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 <Microsoft.VisualBasic.ComClass("6F961B3C-D7F8-431b-9505-06DF59F808E8", "FAB23FE3-F3FB-45a8-9E20-5D191B66016A", "07BCF324-38FC-46d2-AF32-C200C82E7F0E")> _
 Public Class Appointment
        Inherits Objects.BaseObject
@@ -148,21 +146,21 @@ Public Class Appointment
 
            ' Each column is read by name. A missing column or a DBNull value throws before the
            ' base fields are loaded.
-           payingClientIdValue = CType(row.Item(Calvivik.StringTable.Decode("ᓒᒹᓊᓢᒬᓕᒲᓍ")), Integer)
+           payingClientIdValue = CType(row.Item(StringTable.Decode("ᓒᒹᓊᓢᒬᓕᒲᓍ")), Integer)
            ' Text columns are trimmed on load, and the trimmed values are what the properties
            ' return.
-           notesValue = CType(row.Item(Calvivik.StringTable.Decode("ᓖᒪᓙᓙᒷᓘᓝᓎᓜ")), String).Trim
+           notesValue = CType(row.Item(StringTable.Decode("ᓖᒪᓙᓙᒷᓘᓝᓎᓜ")), String).Trim
            ' Stored dates pass through ProcessDate, the same step the date setters apply.
-           bookedOnValue = Me.ProcessDate(CType(row.Item(Calvivik.StringTable.Decode("ᓝᒸᓛᓒᓐᒭᓊᓝᓎᒽᓒᓖᓎ")), Date))
-           lastChangedValue = Me.ProcessDate(CType(row.Item(Calvivik.StringTable.Decode("ᓝᒵᓊᓜᓝᒬᓑᓐ")), Date))
-           bookedByLoginIdValue = CType(row.Item(Calvivik.StringTable.Decode("ᓒᒸᓛᓒᓐᒵᓘᓐᓒᓗ")), Integer)
-           lastChangedByLoginIdValue = CType(row.Item(Calvivik.StringTable.Decode("ᓒᒵᓊᓜᓝᒵᓘᓐᓒᓗ")), Integer)
-           preBookValue = CType(row.Item(Calvivik.StringTable.Decode("ᓕᒹᓛᓎᒫᓘᓘᓔ")), Boolean)
-           bookedOnLineValue = CType(row.Item(Calvivik.StringTable.Decode("ᓕᒼᓘᓕᓊ")), Boolean)
-           totalTimeToBookValue = CType(row.Item(Calvivik.StringTable.Decode("ᓒᒼᓎᓌᓘᓗᓍᓜ")), Integer)
-           isClassValue = CType(row.Item(Calvivik.StringTable.Decode("ᓕᒬᓕᓊᓜᓜ")), Boolean)
-           chargeApptToRoomValue = CType(row.Item(Calvivik.StringTable.Decode("ᓕᒹᓘᓜᓝ")), Boolean)
-           confirmationTypesValue = CType(row.Item(Calvivik.StringTable.Decode("ᓌᒬᓘᓗᓏᓒᓛᓖᓊᓝᓒᓘᓗ")), String).Trim
+           bookedOnValue = Me.ProcessDate(CType(row.Item(StringTable.Decode("ᓝᒸᓛᓒᓐᒭᓊᓝᓎᒽᓒᓖᓎ")), Date))
+           lastChangedValue = Me.ProcessDate(CType(row.Item(StringTable.Decode("ᓝᒵᓊᓜᓝᒬᓑᓐ")), Date))
+           bookedByLoginIdValue = CType(row.Item(StringTable.Decode("ᓒᒸᓛᓒᓐᒵᓘᓐᓒᓗ")), Integer)
+           lastChangedByLoginIdValue = CType(row.Item(StringTable.Decode("ᓒᒵᓊᓜᓝᒵᓘᓐᓒᓗ")), Integer)
+           preBookValue = CType(row.Item(StringTable.Decode("ᓕᒹᓛᓎᒫᓘᓘᓔ")), Boolean)
+           bookedOnLineValue = CType(row.Item(StringTable.Decode("ᓕᒼᓘᓕᓊ")), Boolean)
+           totalTimeToBookValue = CType(row.Item(StringTable.Decode("ᓒᒼᓎᓌᓘᓗᓍᓜ")), Integer)
+           isClassValue = CType(row.Item(StringTable.Decode("ᓕᒬᓕᓊᓜᓜ")), Boolean)
+           chargeApptToRoomValue = CType(row.Item(StringTable.Decode("ᓕᒹᓘᓜᓝ")), Boolean)
+           confirmationTypesValue = CType(row.Item(StringTable.Decode("ᓌᒬᓘᓗᓏᓒᓛᓖᓊᓝᓒᓘᓗ")), String).Trim
 
 
            ' Base fields are read last. If any column above fails, the base fields keep their
@@ -185,7 +183,7 @@ Public Class Appointment
                ' This is overwritten for every row, so after the loop it holds the date of the
                ' last row. Every row must carry this column, or the load stops partway with some
                ' details already added.
-               appointmentDateValue = Me.ProcessDate(CType(row.Item(Calvivik.StringTable.Decode("ᓍᒭᓊᓝᓎ")), Date))
+               appointmentDateValue = Me.ProcessDate(CType(row.Item(StringTable.Decode("ᓍᒭᓊᓝᓎ")), Date))
 
                Dim objAppointmentDetail As New AppointmentDetail
                ' Each detail reads its own fields from the same row.

@@ -2,12 +2,10 @@ Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' One appointment detail row. The Guid attribute must match ClassId, and changing any of these
+''' One appointment detail row. Changing any of these
 ''' GUIDs breaks COM clients registered against the old ones.
 ''' </summary>
-<Guid("7082E38F-8290-44a2-B964-FCB875A7A98D"), _
-ClassInterface(ClassInterfaceType.None), _
-ComClass(AppointmentDetail.ClassId, AppointmentDetail.InterfaceId, AppointmentDetail.EventsId)> _
+<ComClass(AppointmentDetail.ClassId, AppointmentDetail.InterfaceId, AppointmentDetail.EventsId)> _
 Public Class AppointmentDetail
     Inherits BaseObject
 

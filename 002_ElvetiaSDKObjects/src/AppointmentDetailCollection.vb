@@ -3,9 +3,7 @@ Imports System.Runtime.InteropServices
 ''' <summary>
 ''' Exposed to COM. Add keeps the items sorted by StartTime.
 ''' </summary>
-<Guid("8A2B1A6B-339A-4026-81E5-FE664E74F23D"), _
-ClassInterface(ClassInterfaceType.None), _
-ComClass(AppointmentDetailCollection.ClassId, AppointmentDetailCollection.InterfaceId, AppointmentDetailCollection.EventsId)> _
+<ComClass(AppointmentDetailCollection.ClassId, AppointmentDetailCollection.InterfaceId, AppointmentDetailCollection.EventsId)> _
 Public Class AppointmentDetailCollection
     Inherits CollectionBase
 

@@ -4,9 +4,7 @@ Imports Elvetia.SDK.Objects.Enums
 ''' <summary>
 ''' Represents a Elvetia Client.
 ''' </summary>
-<System.Runtime.InteropServices.Guid(Client.ClassId), _
- System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None), _
- Microsoft.VisualBasic.ComClass(Client.ClassId, Client.InterfaceId, Client.EventsId)> _
+<Microsoft.VisualBasic.ComClass(Client.ClassId, Client.InterfaceId, Client.EventsId)> _
 Public Class Client
     Inherits BaseObject
 
@@ -470,10 +468,10 @@ Public Class Client
             Return sexValue
         End Get
         Set(ByVal Value As Enums.Sex)
-            ' Only Female and Male are accepted. The check runs before the state change, so a
-            ' rejected value throws InvalidValueException and leaves both the stored sex and the
+            ' Only Female, Male and Unknown are accepted. The check runs before the state change, so
+            ' a rejected value throws InvalidValueException and leaves both the stored sex and the
             ' object state untouched.
-            If Value <> Enums.Sex.Female AndAlso Value <> Enums.Sex.Male Then _
+            If Value <> Enums.Sex.Female AndAlso Value <> Enums.Sex.Male AndAlso Value <> Enums.Sex.Unknown Then _
              Throw New Exceptions.InvalidValueException(StringTable.Decode("ᒼᓎᓡ"))
             If objectStateValue = Enums.ObjectState.Unchange Then objectStateValue = Enums.ObjectState.Change
             sexValue = Value

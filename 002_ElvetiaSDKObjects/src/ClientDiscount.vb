@@ -185,11 +185,11 @@ Public Class ClientDiscount
     ''' Overrides ObjectState property of the BaseObject because it is Read/Write
     ''' ------------------------------------------------------------------------------------------------
     <Description("The current ObjectState of the discount.")> _
-    Public Overrides Property ObjectState() As Elvetia.SDK.Enums.ObjectState
+    Public Overrides Property ObjectState() As Elvetia.SDK.Objects.Enums.ObjectState
         Get
             ObjectState = MyBase.ObjectState
         End Get
-        Set(ByVal Value As Elvetia.SDK.Enums.ObjectState)
+        Set(ByVal Value As Elvetia.SDK.Objects.Enums.ObjectState)
             ' No Delete check or validation is done here. Callers can set any state, including
             ' moving an object out of Delete, which is what re-enables the Id setter.
             MyBase.ObjectState = Value

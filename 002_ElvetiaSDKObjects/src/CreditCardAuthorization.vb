@@ -3,11 +3,9 @@ Imports System.Xml.Serialization
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' The Guid must equal ClassId so the COM class identity stays consistent.
+''' ComClass carries the class GUID, so the COM class identity stays consistent.
 ''' </summary>
-<ClassInterface(ClassInterfaceType.None)> _
-    <ComClass("EE29034A-F852-4183-885D-2CA36A76FFDA", "A962AB63-68A4-407c-AB17-2F7ED7CAE7E3", "6A07358D-741B-4b62-9515-D38ABADD4EEE")> _
-    <Guid("EE29034A-F852-4183-885D-2CA36A76FFDA")> _
+<ComClass("EE29034A-F852-4183-885D-2CA36A76FFDA", "A962AB63-68A4-407c-AB17-2F7ED7CAE7E3", "6A07358D-741B-4b62-9515-D38ABADD4EEE")> _
     Public Class CreditCardAuthorization
     Protected authorizationIdValue As Integer
     Protected referenceNumberValue As String

@@ -1,5 +1,6 @@
 Public Module Enums
     Public Enum Sex
+        Unknown = 0
         Male = 1
         Female = 2
     End Enum

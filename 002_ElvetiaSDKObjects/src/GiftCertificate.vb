@@ -87,11 +87,11 @@ Public Class GiftCertificate
     End Property
 
     <Description("The current ObjectState of the gift certificate.")> _
-    Public Overloads Overrides Property ObjectState() As Elvetia.SDK.Enums.ObjectState
+    Public Overloads Overrides Property ObjectState() As Elvetia.SDK.Objects.Enums.ObjectState
         Get
             Return MyBase.ObjectState
         End Get
-        Set(ByVal Value As Elvetia.SDK.Enums.ObjectState)
+        Set(ByVal Value As Elvetia.SDK.Objects.Enums.ObjectState)
             objectStateValue = Enums.ObjectState.Add
         End Set
     End Property

@@ -54,11 +54,11 @@ Public Class MailOrder
 
 
     <Description("The current ObjectState of mail order.")> _
-    Public Overloads Overrides Property ObjectState() As Elvetia.SDK.Enums.ObjectState
+    Public Overloads Overrides Property ObjectState() As Elvetia.SDK.Objects.Enums.ObjectState
         Get
             Return MyBase.ObjectState
         End Get
-        Set(ByVal Value As Elvetia.SDK.Enums.ObjectState)
+        Set(ByVal Value As Elvetia.SDK.Objects.Enums.ObjectState)
             objectStateValue = Enums.ObjectState.Add
         End Set
 

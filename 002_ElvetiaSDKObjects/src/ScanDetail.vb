@@ -2,12 +2,9 @@ Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
 ''' <summary>
-''' The Guid attribute repeats ClassId, and the two must stay equal because both name this COM
-''' class.
+''' ComClass carries ClassId, which names this COM class.
 ''' </summary>
-<Guid("735DCA02-AD38-429d-AB9E-D5ECFBD8A4DF")> _
 <ComClass(ScanDetail.ClassId, ScanDetail.InterfaceId, ScanDetail.EventsId)> _
-<ClassInterface(ClassInterfaceType.None)> _
 Public Class ScanDetail : Inherits BaseObject
 
     ' These  GUIDs provide the COM identity for this class 

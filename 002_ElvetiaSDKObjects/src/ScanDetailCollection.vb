@@ -1,10 +1,9 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' The Guid attribute repeats ClassId and must stay equal to it.
+''' ComClass carries ClassId, which names this COM class.
 ''' </summary>
-<ComClass(ScanDetailCollection.ClassId, ScanDetailCollection.InterfaceId, ScanDetailCollection.EventsId),
-Guid("C7DFB33F-8A4A-4a72-BBF7-4071BF4C3AB6"), ClassInterface(ClassInterfaceType.None)> _
+<ComClass(ScanDetailCollection.ClassId, ScanDetailCollection.InterfaceId, ScanDetailCollection.EventsId)> _
 Public Class ScanDetailCollection : Inherits CollectionBase
 
     ' These  GUIDs provide the COM identity for this class 

@@ -2,12 +2,9 @@ Imports System.Runtime.InteropServices
 Imports System.ComponentModel
 
 ''' <summary>
-''' The Guid attribute repeats ClassId, and the two must stay equal because both name this COM
-''' class.
+''' ComClass carries ClassId, which names this COM class.
 ''' </summary>
-<Guid("E719DC3F-25D2-4be5-A353-CA12479CD683")> _
 <ComClass(ScanHeader.ClassId, ScanHeader.InterfaceId, ScanHeader.EventsId)> _
-<ClassInterface(ClassInterfaceType.None)> _
 Public Class ScanHeader : Inherits BaseObject
 
     ' These  GUIDs provide the COM identity for this class 
