@@ -558,7 +558,7 @@ namespace ObmeZo {
                 //Look for the elvetia config file automatically
                 string ElvetiaDir = "";
                 try {
-                    RegistryKey ElvetiaRegKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, "").OpenSubKey(_ElvetiaKey);
+                    RegistryKey ElvetiaRegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(_ElvetiaKey);
                     ElvetiaDir = ElvetiaRegKey.GetValue(_ElvetiaKeyValue).ToString();
                     ElvetiaRegKey.Close();
                 } catch (Exception oEx) {

@@ -324,7 +324,7 @@ namespace ObmeZo.Logger
 			{
 				// Includes padded zeroes for month and day so sorted
 				// filenames will have days in proper calendar order.
-				return string.Format(@"{0}\{1}-{2:yyMMdd}.log", _logDir, _prefix, DateTime.Now);
+				return Path.Combine(_logDir, string.Format("{0}-{1:yyMMdd}.log", _prefix, DateTime.Now));
 			}
 		}
 

@@ -24,7 +24,7 @@ Imports Microsoft.VisualBasic
 
 #Region " Collection Code "
 
-    Public ReadOnly Property Item(ByVal index As Integer) As AccountPayment
+    Default Public ReadOnly Property Item(ByVal index As Integer) As AccountPayment
         Get
             ' An index outside the list throws from the underlying list.
             Return CType(List(index), AccountPayment)

@@ -18,7 +18,7 @@ Public Class GiftCertificateCollection
     ''' <summary>
     ''' CollectionBase throws ArgumentOutOfRangeException when the index is outside 0 to Count - 1.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal index As Integer) As GiftCertificate
+    Default Public ReadOnly Property Item(ByVal index As Integer) As GiftCertificate
         Get
             Return CType(Me.List(index), GiftCertificate)
         End Get

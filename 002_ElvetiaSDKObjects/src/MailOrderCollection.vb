@@ -15,7 +15,7 @@ Public Class MailOrderCollection
 #End Region
 
 #Region " Iitem "
-    Public ReadOnly Property Item(ByVal index As Integer) As MailOrder
+    Default Public ReadOnly Property Item(ByVal index As Integer) As MailOrder
         Get
             ' CollectionBase throws ArgumentOutOfRangeException for an index outside 0 to Count -
             ' 1.

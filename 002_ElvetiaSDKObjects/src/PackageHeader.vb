@@ -435,7 +435,7 @@ Public Class PackageHeaderCollection
     ''' Casts the stored entry to PackageHeader. An index outside 0 to Count - 1 throws from the
     ''' underlying list.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal index As Integer) As PackageHeader
+    Default Public ReadOnly Property Item(ByVal index As Integer) As PackageHeader
         Get
             Return CType(List(index), PackageHeader)
         End Get

@@ -11,7 +11,7 @@ Public Class PaymentTypeCollection
     Public Const InterfaceId As String = "50B2BBE8-6BD4-4f5c-B990-3125B154D1AB"
     Public Const EventsId As String = "3B6BDBE2-1B48-4262-B583-BD3B17F6ABA9"
 
-    Public ReadOnly Property Item(ByVal index As Integer) As PaymentType
+    Default Public ReadOnly Property Item(ByVal index As Integer) As PaymentType
         Get
             Return DirectCast(List.Item(index), PaymentType)
         End Get

@@ -17,7 +17,7 @@ Public Class ScanDetailCollection : Inherits CollectionBase
     ''' There is no range check here. An index outside 0 to Count - 1 makes the underlying list
     ''' throw ArgumentOutOfRangeException.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal index As Integer) As ScanDetail
+    Default Public ReadOnly Property Item(ByVal index As Integer) As ScanDetail
         Get
             Return CType(List.Item(index), ScanDetail)
         End Get

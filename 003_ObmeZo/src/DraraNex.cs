@@ -135,6 +135,7 @@ namespace ObmeZo
 				{
 					AppDomainSetup setup = new AppDomainSetup();
 					setup.ShadowCopyFiles = true.ToString();
+					setup.ApplicationBase = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
 					_ad = AppDomain.CreateDomain("domain." + Guid.NewGuid().ToString(),
 												 AppDomain.CurrentDomain.Evidence, 
 												 setup);

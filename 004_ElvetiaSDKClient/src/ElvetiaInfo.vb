@@ -254,10 +254,11 @@ End Class
         Public Overrides ReadOnly Property ExtensionType() As System.Type
             Get
                 ' The extension type depends on whether the executing assembly's full name
-                ' contains this text.
-                Return If(Reflection.Assembly.GetExecutingAssembly.GetName.FullName.IndexOf(StringDecoder.Decode("ᒶᓒᓕᓕᓎᓗᓗᓒᓞᓖᒬᒸᒼᒭᒴ")) > -1, _
+                ' contains this text; where neither name resolves in this assembly, it is
+                ' GZipExtension itself.
+                Return If(If(Reflection.Assembly.GetExecutingAssembly.GetName.FullName.IndexOf(StringDecoder.Decode("ᒶᓒᓕᓕᓎᓗᓗᓒᓞᓖᒬᒸᒼᒭᒴ")) > -1, _
                 System.Type.GetType(StringDecoder.Decode("ᒶᓒᓕᓕᓎᓗᓗᓒᓞᓖᒬᒸᒗᒼᒭᒴᒗᒬᓕᓒᓎᓗᓝᒗᒰᓃᓒᓙᒮᓡᓝᓎᓗᓜᓒᓘᓗ")), _
-                System.Type.GetType(StringDecoder.Decode("ᒶᓒᓕᓕᓎᓗᓗᓒᓞᓖᒗᒼᒭᒴᒗᒬᓕᓒᓎᓗᓝᒗᒰᓃᓒᓙᒮᓡᓝᓎᓗᓜᓒᓘᓗ")))
+                System.Type.GetType(StringDecoder.Decode("ᒶᓒᓕᓕᓎᓗᓗᓒᓞᓖᒗᒼᒭᒴᒗᒬᓕᓒᓎᓗᓝᒗᒰᓃᓒᓙᒮᓡᓝᓎᓗᓜᓒᓘᓗ"))), GetType(GZipExtension))
             End Get
         End Property
 
