@@ -186,7 +186,7 @@ End Class
                 Me.inMemoryStream.Flush()
                 ' Rewound so the deserializer reads from the start.
                 Me.inMemoryStream.Position = 0
-            Catch ex As System.IO.InvalidDataException
+            Catch ex As Exception When TypeOf ex Is System.IO.InvalidDataException OrElse TypeOf ex Is System.IO.IOException
                 If (CType(Me.m_stream, Stream).CanSeek) Then
                     CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
                 End If
