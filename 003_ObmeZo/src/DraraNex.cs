@@ -147,7 +147,7 @@ namespace ObmeZo
 						_ad.SetData("IS_BUSY", false);
 						_ad.SetData("FORCE_STOP", false);
 						
-						_ad.CreateInstanceFrom(_plugin + ".dll", "ObmeZo." + _plugin);
+						_ad.CreateInstanceFrom(Path.Combine(setup.ApplicationBase, _plugin + ".dll"), "ObmeZo." + _plugin);
 
 						if ((bool)_ad.GetData("FORCE_STOP"))
 						{
