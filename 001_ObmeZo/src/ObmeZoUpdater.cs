@@ -36,7 +36,7 @@ namespace ObmeZo
           string fileName = Path.GetFileName(sourceFile);
           if (File.Exists(fileName))
           {
-            File.Move(fileName, "update_backup\\" + fileName);
+            File.Move(fileName, Path.Combine("update_backup", fileName));
           }
         }
       }

@@ -1,0 +1,35 @@
+using System.Diagnostics;
+using Xunit;
+
+public class HostTests
+{
+    [Fact]
+    public void DebugRunPollsUntilTheProductKeyCheckRefusesTheSampleGuid()
+    {
+        using (PluginFolder plugin = new PluginFolder())
+        {
+            Process host = plugin.StartHost("debug");
+            string line;
+            string seen = "";
+            while ((line = host.StandardOutput.ReadLine()) != null && !line.Contains("Could not logon"))
+                seen += line + "\n";
+            host.Kill();
+            Assert.Contains("Plugin: BraneTor version 1.0", seen);
+            Assert.Contains("Checking for update.", seen);
+            Assert.EndsWith("Could not logon to Elvetia: Invalid elvetia GUID", line);
+        }
+    }
+
+    [Fact]
+    public void ForcedStopEndsTheDebugRun()
+    {
+        using (PluginFolder plugin = new PluginFolder())
+        {
+            plugin.Write("BraneTorElvetia.ini", PluginFolder.Elvetia.Replace("SDK=", "Unused="));
+            Process host = plugin.StartHost("debug");
+            string output = host.StandardOutput.ReadToEnd();
+            host.WaitForExit();
+            Assert.Contains("Fatal Exception: The plugin BraneTor forced the service to stop. Please check the logs.", output);
+        }
+    }
+}
