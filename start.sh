@@ -3,7 +3,7 @@
 # the service host in debug mode from the build output folder. Arguments go to the stand-ins.
 set -e
 cd "$(dirname "$0")"
-dotnet build ObmeZo.sln -v q -nologo
+dotnet build ObmeZo.sln -v q -nologo -clp:ErrorsOnly
 export MONO_IOMAP=all
 mono stubs/StandIns/bin/Debug/net48/StandIns.exe "$@" > stubs.log 2>&1 &
 trap "kill $!" EXIT
