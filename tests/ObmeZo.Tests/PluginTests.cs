@@ -107,4 +107,21 @@ public class PluginTests
             Assert.Equal("old", File.ReadAllText(Path.Combine(plugin.Dir, "notes.txt")));
         }
     }
+
+    [Fact]
+    public void FailedApplyRollsTheBackupBack()
+    {
+        using (PluginFolder plugin = new PluginFolder())
+        {
+            string site = Path.Combine(plugin.Dir, "site");
+            File.WriteAllText(Path.Combine(site, "notes.txt"), "new");
+            File.WriteAllText(Path.Combine(site, "sub"), "a file where the install has a folder");
+            plugin.Write("notes.txt", "old");
+            Directory.CreateDirectory(Path.Combine(plugin.Dir, "sub", "sub"));
+            File.WriteAllText(Path.Combine(site, "current_version.txt"), "1.1\n" + new Uri(Path.Combine(site, "notes.txt")).AbsoluteUri + "\n" + new Uri(Path.Combine(site, "sub")).AbsoluteUri + "\n");
+            plugin.Load();
+            Assert.Contains("Rolling back update.", plugin.Log);
+            Assert.Equal("old", File.ReadAllText(Path.Combine(plugin.Dir, "notes.txt")));
+        }
+    }
 }

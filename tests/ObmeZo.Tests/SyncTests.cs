@@ -120,4 +120,18 @@ public class SyncTests
             server.Stop();
         }
     }
+
+    [Fact]
+    public void LoggedPostsHideTheOrgPassword()
+    {
+        AppDomain.CurrentDomain.SetData("IS_DEBUG", false);
+        string cwd = Environment.CurrentDirectory;
+        object plugin = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(typeof(BraneTor));
+        Environment.CurrentDirectory = cwd;
+        typeof(BraneTor).GetField("iniOrgPassword", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).SetValue(plugin, "obmezo");
+        string logged = (string)typeof(BraneTor).GetMethod("RedactPost", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+            .Invoke(plugin, new object[] { Request("obmezo", "GetGiftCertificates", "") });
+        Assert.Contains("<OrgPassword>***</OrgPassword>", logged);
+        Assert.DoesNotContain("obmezo", logged);
+    }
 }
