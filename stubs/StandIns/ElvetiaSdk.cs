@@ -26,7 +26,6 @@ namespace StandIns
         private readonly string _password;
         private readonly HashSet<string> _sessions = new HashSet<string>();
         private readonly Dictionary<int, object> _records = new Dictionary<int, object>();
-        private readonly Dictionary<int, string> _tickets = new Dictionary<int, string>();
         private int _lastId;
 
         public ElvetiaSdk(string user, string password)
@@ -141,7 +140,7 @@ namespace StandIns
                     {
                         object th;
                         if (!_records.TryGetValue((int)id, out th) || !(th is TransactionHeader)) continue;
-                        heads.Add(new XElement("TransHead", new XElement("iid", (int)id), new XElement("cinvoiceno", _tickets[(int)id]),
+                        heads.Add(new XElement("TransHead", new XElement("iid", (int)id), new XElement("cinvoiceno", string.Format("T{0:D6}", (int)id)),
                             new XElement("ndrawerid", ((TransactionHeader)th).DrawerId),
                             new XElement("tdatetime", ((TransactionHeader)th).TransactionDateTime.ToString("s")),
                             new XElement("iclientid", ((TransactionHeader)th).ClientId)));
@@ -160,7 +159,6 @@ namespace StandIns
             {
                 int id = ++_lastId;
                 _records[id] = received;
-                if (received is TransactionHeader) _tickets[id] = string.Format("T{0:D6}", id);
                 return id;
             }
             if (returns.IsValueType) return Activator.CreateInstance(returns);

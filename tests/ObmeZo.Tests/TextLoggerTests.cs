@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using ObmeZo.Logger;
 using Xunit;
 
@@ -31,17 +32,8 @@ public class TextLoggerTests
         Assert.DoesNotContain("below the level", log);
         Assert.Equal(Path.Combine(dir, string.Format("ObmeZo-{0:yyMMdd}.log", DateTime.Now)), TextLogger.LogPath);
         Assert.Equal(new[] { "ObmeZo-260103.log", "ObmeZo-260104.log", Path.GetFileName(TextLogger.LogPath) },
-            Array.ConvertAll(Directory.GetFiles(dir), f => Path.GetFileName(f)).OrderForTest());
+            Directory.GetFiles(dir).Select(Path.GetFileName).OrderBy(n => n, StringComparer.Ordinal));
         TextLogger.Enabled = false;
         Directory.Delete(dir, true);
-    }
-}
-
-static class Ordering
-{
-    public static string[] OrderForTest(this string[] names)
-    {
-        Array.Sort(names, StringComparer.Ordinal);
-        return names;
     }
 }
