@@ -223,7 +223,7 @@ namespace ObmeZo {
                 cPostLog = apiXmlHeader; ;
                 cPostLog += "<Action>GetGiftCertificates</Action>";
                 cPostLog += apiXmlFooter;
-                mPost = new HttpPost(iniApi, cPostLog);
+                mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                 TextLogger.Log(LogLevel.Data, RedactPost(cPostLog));
                 TextLogger.Log(LogLevel.Data, mPost.PostResponse);
 
@@ -291,7 +291,7 @@ namespace ObmeZo {
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                             cPostLog += String.Format("<Param2>{0}</Param2>", tranInfo.TicketNumber);
                             cPostLog += apiXmlFooter;
-                            mPost = new HttpPost(iniApi, cPostLog);
+                            mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                         }
                         else {
                             TextLogger.Log(LogLevel.Warning, "The gift certificate {0} already exists in Elvetia. Nothing to do.", cGiftId);
@@ -299,7 +299,7 @@ namespace ObmeZo {
                             cPostLog += "<Action>DuplicateGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                             cPostLog += apiXmlFooter;
-                            mPost = new HttpPost(iniApi, cPostLog);
+                            mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                         }
                         TextLogger.Log(LogLevel.Data, RedactPost(cPostLog));
                         okayToProcess = false;
@@ -357,7 +357,7 @@ namespace ObmeZo {
                                 cPostLog += "<Action>ErrorAddClient</Action>";
                                 cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                                 cPostLog += apiXmlFooter;
-                                mPost = new HttpPost(iniApi, cPostLog);
+                                mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                                 TextLogger.Log(LogLevel.Data, RedactPost(cPostLog));
                                 okayToProcess = false;
                             }
@@ -406,7 +406,7 @@ namespace ObmeZo {
                                     cPostLog += "<Action>ErrorAddRecipient</Action>";
                                     cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                                     cPostLog += apiXmlFooter;
-                                    mPost = new HttpPost(iniApi, cPostLog);
+                                    mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                                     TextLogger.Log(LogLevel.Data, RedactPost(cPostLog));
                                     okayToProcess = false;
                                 }
@@ -460,7 +460,7 @@ namespace ObmeZo {
                             cPostLog += String.Format("<Param2>{0}</Param2>", cTicket);
                             cPostLog += String.Format("<Param3>{0}</Param3>", iTransactionId.ToString());
                             cPostLog += apiXmlFooter;
-                            mPost = new HttpPost(iniApi, cPostLog);
+                            mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                             TextLogger.Log(LogLevel.Info, "Added Gift Certificate with Ticket #{0} (Header {1})", cTicket, iTransactionId);
                         }
                         catch (Exception ee) {
@@ -469,7 +469,7 @@ namespace ObmeZo {
                             cPostLog += "<Action>ErrorAddGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                             cPostLog += apiXmlFooter;
-                            mPost = new HttpPost(iniApi, cPostLog);
+                            mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
                             TextLogger.Log(LogLevel.Data, RedactPost(cPostLog));
                         }
                     }
@@ -603,7 +603,7 @@ namespace ObmeZo {
                 }
             }
             catch {
-                TextLogger.Log(LogLevel.Error, "The {0} value Elvetia.GUID is missing or incorrect. Please correct the value and try again.", _iniFileName);
+                TextLogger.Log(LogLevel.Error, "The {0} value Elvetia.GUID is missing or incorrect. Please correct the value and try again.", initialFile.FileName);
                 return false;
             }
             LogIniValue("Elvetia", "GUID", iniGuid);

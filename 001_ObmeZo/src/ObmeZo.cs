@@ -28,8 +28,7 @@ namespace ObmeZo
 			{
 				HttpWebRequest req = (HttpWebRequest)HttpWebRequest.Create(url);
 
-				// 2 second timeout.
-				req.Timeout = (int)new TimeSpan(0, 0, 2).TotalMilliseconds;
+				req.Timeout = (int)new TimeSpan(0, 0, timeoutSeconds).TotalMilliseconds;
 
 				// Notice how we need the xmlq= part.
 				string postData;

@@ -29,7 +29,7 @@ public class PluginTests
         {
             plugin.Write("BraneTorElvetia.ini", PluginFolder.Elvetia.Replace("GUID=00000000-0000-0000-0000-000000000000", "GUID=not-a-guid"));
             Assert.True(plugin.Load());
-            Assert.Contains("Elvetia.GUID is missing or incorrect", plugin.Log);
+            Assert.Contains("BraneTorElvetia.ini value Elvetia.GUID is missing or incorrect", plugin.Log);
         }
     }
 
