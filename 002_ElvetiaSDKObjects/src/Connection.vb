@@ -1,7 +1,7 @@
 Namespace Global.Elvetia.SDK.Connection
 
     ''' <summary>
-    ''' The DataRow column names that PackageHeader and PaymentType read and write.
+    ''' The DataRow column names that PackageHeader, PaymentType and GiftCertificate read and write.
     ''' </summary>
     Friend NotInheritable Class Fields
         Private Sub New()

@@ -119,7 +119,7 @@ Public Class GiftCertificate
         ' and loses them only on the next Load.
         giftCertificateNumberValue = CType(row("strName"), String).Trim()
         purchasedForClientIdValue = CType(row("iiClientId"), Integer)
-        purchasedByClientIdValue = CType(row("iiClientId"), Integer)
+        purchasedByClientIdValue = CType(row(Connection.Fields.iPurchasedByClientId), Integer)
         giftTypeIdValue = CType(row("iiGiftCertTypeId"), Integer)
         employeeIdValue = CType(row("iiemployeeId"), Integer)
         priceValue = CType(row("mPrice"), Decimal)
@@ -150,7 +150,7 @@ Public Class GiftCertificate
 
         row("strName") = GiftCertificateNumber
         row("iiClientId") = purchasedForClientIdValue
-        row("iiClientId") = PurchasedByClientId
+        row(Connection.Fields.iPurchasedByClientId) = PurchasedByClientId
         row("iiemployeeId") = EmployeeId
         row("mPrice") = Price
         row("mOrginalAmt") = OriginAmount

@@ -496,6 +496,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             preTaxedValue = Value
 
         End Set
@@ -574,7 +577,10 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
-           showNotesValue = Value
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
+            showNotesValue = Value
 
         End Set
     End Property
@@ -584,6 +590,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             isOnSaleValue = Value
 
         End Set
@@ -650,6 +659,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             isNonTaxableValue = Value
 
         End Set
@@ -660,6 +672,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             ignoreDiscountsValue = Value
 
         End Set
@@ -670,6 +685,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             isDiscontinuedValue = Value
 
         End Set
@@ -697,6 +715,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             preLabaledFlagValue = Value
 
         End Set
@@ -707,6 +728,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             hasCommissionOverrideValue = Value
 
         End Set
@@ -819,6 +843,9 @@ Public Class Product
         End Get
         Set(ByVal Value As Boolean)
 
+            If (Me.objectStateValue = Enums.ObjectState.Unchange) Then
+                Me.objectStateValue = Enums.ObjectState.Change
+            End If
             allowPointsValue = Value
 
         End Set

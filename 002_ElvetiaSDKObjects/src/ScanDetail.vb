@@ -49,6 +49,9 @@ Public Class ScanDetail : Inherits BaseObject
             Return clientIdValue
         End Get
         Set(ByVal Value As Integer)
+            If objectStateValue = Enums.ObjectState.Unchange Then
+                objectStateValue = Enums.ObjectState.Change
+            End If
             clientIdValue = Value
         End Set
     End Property

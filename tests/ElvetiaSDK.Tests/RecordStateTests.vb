@@ -18,6 +18,18 @@ Public Class RecordStateTests
     End Sub
 
     <Fact>
+    Public Sub SettersMarkAnUnchangedRecordChanged()
+        Dim product As New Product()
+        product.ObjectState = Enums.ObjectState.Unchange
+        product.ShowNotes = True
+        Assert.Equal(Enums.ObjectState.Change, product.ObjectState)
+        Dim scan As New ScanDetail()
+        scan.ObjectState = Enums.ObjectState.Unchange
+        scan.ClientId = 4
+        Assert.Equal(Enums.ObjectState.Change, scan.ObjectState)
+    End Sub
+
+    <Fact>
     Public Sub DateDeletedDeletesUnlessItIsAnEmptyDate()
         Dim client As New Client()
         client.DateDeleted = #12/30/1899 2:00:00 PM#
