@@ -152,9 +152,9 @@ End Class
             Try
                 Dim comStream As GZipStream = New GZipStream(Me.m_stream, CompressionMode.Decompress, True)
 
-                ' VB bounds are inclusive, so this holds 2 * length + 1 bytes, e.g. 101 for a
-                ' 50-byte body.
-                Dim bytInflate() As Byte = New Byte(CType(Me.m_stream.Length, Integer) * 2) {}
+                ' VB bounds are inclusive, so this holds 2 * length + 1 bytes, and at least 101 so
+                ' that the first 100-byte read fits.
+                Dim bytInflate() As Byte = New Byte(Math.Max(CType(Me.m_stream.Length, Integer) * 2, 100)) {}
                 Dim byteRead As Integer = 0
                 Dim iMemBytes As Integer = 0
                 Dim inflI As Integer = 0
@@ -196,8 +196,8 @@ End Class
                     CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
                 End If
                 reader.Close()
-                ' ASCII gives one byte per character, so xml.Length is also the byte count.
-                Me.inMemoryStream.Write(System.Text.Encoding.ASCII.GetBytes(xml), 0, xml.Length)
+                Dim xmlBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(xml)
+                Me.inMemoryStream.Write(xmlBytes, 0, xmlBytes.Length)
                 Me.inMemoryStream.Flush()
                 Me.inMemoryStream.Position = 0
 

@@ -84,6 +84,8 @@ Public Class EncryptExtension
 
     Public Overrides Sub Initialize(ByVal initializer As Object)
         cryptoSvcProv = DirectCast(initializer, SymmetricAlgorithm)
+        ' The initializer is cached per method; each message gets a key and IV of its own.
+        If cryptoSvcProv IsNot Nothing Then cryptoSvcProv = InitializeCryptoServiceProvider()
     End Sub
 
     Public Overrides Sub ProcessMessage(ByVal message As SoapMessage)
@@ -168,6 +170,7 @@ Public Class EncryptExtension
                     'We were accidently decrypting non encrypted data
                     If oldStream.CanSeek Then
                         oldStream.Seek(0, SeekOrigin.Begin)
+                        strmReader.DiscardBufferedData()
                     End If
                     symmKey = strmReader.ReadToEnd()
                     strmReader.Close()

@@ -42,6 +42,29 @@ Public Class ClientTests
     End Sub
 
     <Fact>
+    Public Sub EachRequestHasItsOwnKeyAndAPlainFaultKeepsItsText()
+        Dim sent As New List(Of String)
+        Dim fault As String = "<?xml version=""1.0"" encoding=""utf-8""?><soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body><soap:Fault>" &
+            "<faultcode>soap:Server</faultcode><faultstring>System.Web.Services.Protocols.SoapException: Café closed</faultstring></soap:Fault></soap:Body></soap:Envelope>"
+        Dim server As New StandIns.StandInServer(StandIns.StandInServer.FreePort(), Sub(ctx)
+                                                                                     SyncLock sent
+                                                                                         sent.Add(New IO.StreamReader(ctx.Request.InputStream).ReadToEnd())
+                                                                                     End SyncLock
+                                                                                     StandIns.StandInServer.Reply(ctx, 500, "text/xml; charset=utf-8", fault)
+                                                                                 End Sub)
+        server.Start()
+        Try
+            Dim client As SoapClient = sdk.BehindKeyCheck()
+            client.Url = "http://127.0.0.1:" & server.Port & "/ElvetiaSDK.asmx"
+            Assert.Contains("Café closed", Assert.ThrowsAny(Of SoapException)(Function() client.Logon("admin", "admin")).Message)
+            Assert.ThrowsAny(Of SoapException)(Function() client.Logon("admin", "admin"))
+            Assert.NotEqual(sent(0).Split({"||%%"}, StringSplitOptions.None)(0), sent(1).Split({"||%%"}, StringSplitOptions.None)(0))
+        Finally
+            server.Stop()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClientQueriesAndWritesComeBackThroughTheWire()
         Dim client As SoapClient = sdk.LoggedOn()
         Dim person As New Client()
