@@ -530,8 +530,8 @@ namespace ObmeZo {
                 string cLogNoActivity = initialFile.IniReadValue("Settings", "LogNoActivity");
                 if (cLogNoActivity == "" || cLogNoActivity == ":" || cLogNoActivity == "o") throw new FormatException();
 
-                bool rLogNoActivity = ":yes:true:1:on:".Contains(cLogNoActivity.ToLower());
-                if (rLogNoActivity == false && (":no:false:0:off:".Contains(cLogNoActivity.ToLower()) == false)) {
+                bool rLogNoActivity = ":yes:true:1:on:".Contains(":" + cLogNoActivity.ToLower() + ":");
+                if (rLogNoActivity == false && (":no:false:0:off:".Contains(":" + cLogNoActivity.ToLower() + ":") == false)) {
                     throw new FormatException();
                 }
                 iniLogNoActivity = rLogNoActivity;
@@ -568,8 +568,8 @@ namespace ObmeZo {
                 ElvetiaDir += _ElvetiaConfig;
                 try {
                     XmlDocument xmlConfigFile = new XmlDocument();
-                    XmlReader xmlReader = XmlReader.Create(ElvetiaDir);
-                    xmlConfigFile.Load(xmlReader);
+                    using (XmlReader xmlReader = XmlReader.Create(ElvetiaDir))
+                        xmlConfigFile.Load(xmlReader);
                     foreach (XmlNode xNode in xmlConfigFile.SelectNodes("/configuration/appSettings/add")) {
                         string xmlResultText = xNode.OuterXml.ToString();
                         if (Regex.IsMatch(xmlResultText, "ElvetiaDir")) {

@@ -32,7 +32,7 @@ namespace ObmeZo
 
 				// Notice how we need the xmlq= part.
 				string postData;
-				postData = "xmlq=" + xmlPayload;
+				postData = "xmlq=" + WebUtility.UrlEncode(xmlPayload);
 				
 				// Encode the parameters as form data:
 				byte[] formData = Encoding.UTF8.GetBytes(postData);
@@ -407,7 +407,7 @@ namespace ObmeZo.Logger
 				object[] entry = (object[])queue.Dequeue();
 				LogLevel logLevel = (LogLevel)entry[0];
 				string s = (string)entry[1];
-				Log(logLevel, s);
+				Log(logLevel, "{0}", s);
 			}
 			queue.TrimToSize();
 		}

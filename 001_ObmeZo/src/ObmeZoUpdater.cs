@@ -90,9 +90,9 @@ namespace ObmeZo
           FileInfo fi = new FileInfo(backupFile);
           fi.CopyTo(fi.Name, true);
         }
-        catch
+        catch (Exception ex)
         {
-
+          TextLogger.Log(LogLevel.Error, "{0} could not be restored: {1}", backupFile, ex.Message);
         }
       }
 
@@ -101,13 +101,14 @@ namespace ObmeZo
     public static bool CheckUpdate(string updateURL, int majorVersion, int minorVersion)
     {
       WebClient webclient = new WebClient();
+      Stream stream = null;
       try
       {
         TextLogger.Log(LogLevel.Info, "Checking for update.");
 
         string[] files = new string[100];
 
-        Stream stream = webclient.OpenRead(updateURL + @"/current_version.txt");
+        stream = webclient.OpenRead(updateURL + @"/current_version.txt");
         StreamReader sr = new StreamReader(stream);
 
         string line1 = sr.ReadLine();
@@ -150,8 +151,8 @@ namespace ObmeZo
               {
                 string[] path = files[i].Split('/');
                 string fileName = path[path.Length - 1];
-                WebClient cln = new WebClient();
-                cln.DownloadFile(files[i], @"update/" + fileName);
+                using (WebClient cln = new WebClient())
+                  cln.DownloadFile(files[i], @"update/" + fileName);
                 if (File.Exists(@"update/" + fileName))
                 {
                   successful_download++;
@@ -179,6 +180,12 @@ namespace ObmeZo
       catch (Exception ex)
       {
         Console.WriteLine(ex);
+        return false;
+      }
+      finally
+      {
+        if (stream != null) stream.Close();
+        webclient.Dispose();
       }
 
       if (!Directory.Exists("update")) return false;

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Net;
 using System.Text;
+using System.Web;
 using System.Xml;
 
 namespace StandIns
@@ -30,7 +31,7 @@ namespace StandIns
         {
             string body = new StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd();
             XmlDocument request = new XmlDocument();
-            request.LoadXml(body.StartsWith("xmlq=") ? body.Substring(5) : body);
+            request.LoadXml(HttpUtility.ParseQueryString(body)["xmlq"]);
             string answer;
             lock (this)
             {

@@ -19,13 +19,13 @@ public class SyncTests
     [Fact]
     public void ObmeZoSideHandsOutCertificatesRefusesAWrongPasswordAndTakesTheirTickets()
     {
-        GiftApi api = new GiftApi(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GiftCertificates.xml"), "1001", "obmezo");
+        GiftApi api = new GiftApi(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GiftCertificates.xml"), "1001", "ob+me&zo");
         StandInServer server = new StandInServer(StandInServer.FreePort(), api.Handle);
         server.Start();
         string url = "http://127.0.0.1:" + server.Port + "/GiftAPI";
         try
         {
-            XmlNodeList pending = new ObmeZoResponseXml(new HttpPost(url, Request("obmezo", "GetGiftCertificates", "")).PostResponse).doc
+            XmlNodeList pending = new ObmeZoResponseXml(new HttpPost(url, Request("ob+me&amp;zo", "GetGiftCertificates", "")).PostResponse).doc
                 .SelectNodes("/ObmeZoResponse/GiftCertificates/GiftCertificate");
             Assert.Equal(2, pending.Count);
             Assert.Equal("GC-5002", pending[1]["GiftID"].InnerText);
@@ -35,8 +35,8 @@ public class SyncTests
             Assert.Equal("OrgPassword", refused.error_loc);
             Assert.Null(refused.doc.DocumentElement);
 
-            new HttpPost(url, Request("obmezo", "AddGiftCertificate", "<Param>5001</Param><Param2>T000002</Param2><Param3>2</Param3>"));
-            pending = new ObmeZoResponseXml(new HttpPost(url, Request("obmezo", "GetGiftCertificates", "")).PostResponse).doc
+            new HttpPost(url, Request("ob+me&amp;zo", "AddGiftCertificate", "<Param>5001</Param><Param2>T000002</Param2><Param3>2</Param3>"));
+            pending = new ObmeZoResponseXml(new HttpPost(url, Request("ob+me&amp;zo", "GetGiftCertificates", "")).PostResponse).doc
                 .SelectNodes("/ObmeZoResponse/GiftCertificates/GiftCertificate");
             Assert.Equal(1, pending.Count);
             Assert.Equal("1", pending[0]["Attempts"].InnerText);
