@@ -93,11 +93,20 @@ namespace ObmeZo
 			
 			// Give the thread some time to stop, and the domain to finish what it's 
 			// doing -- shouldn't take too long, but there's no way to know...
+			// The worker thread unloads and clears _ad on its own, so one copy is read per loop.
 			int loopCount = 0;
-			while (loopCount++ < 30 && _ad != null)
+			AppDomain ad;
+			while (loopCount++ < 30 && (ad = _ad) != null)
 			{
-				if (!(bool)_ad.GetData("IS_BUSY"))
+				try
+				{
+					if ((ad.GetData("IS_BUSY") as bool?) != true)
+						break;
+				}
+				catch (AppDomainUnloadedException)
+				{
 					break;
+				}
 				Thread.Sleep(250);
 			}
 			_t.Abort();
@@ -160,6 +169,10 @@ namespace ObmeZo
 						AppDomain.Unload(_ad);
 						_ad = null;
 					}
+				}
+				catch (ThreadAbortException)
+				{
+					// OnStop aborts this thread: that is the stop itself, not a fatal error.
 				}
 				catch (Exception e) 
 				{

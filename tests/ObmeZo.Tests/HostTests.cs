@@ -1,4 +1,6 @@
 using System.Diagnostics;
+using System.IO;
+using System.Threading;
 using Xunit;
 
 public class HostTests
@@ -17,6 +19,23 @@ public class HostTests
             Assert.Contains("Plugin: BraneTor version 1.0", seen);
             Assert.Contains("Checking for update.", seen);
             Assert.EndsWith("Could not logon to Elvetia: Invalid elvetia GUID", line);
+        }
+    }
+
+    [Fact]
+    public void ServiceRunPollsUntilItIsStopped()
+    {
+        using (PluginFolder plugin = new PluginFolder())
+        {
+            ProcessStartInfo info = new ProcessStartInfo("mono-service", "--no-daemon -l:obmezo.lock ObmeZo.exe");
+            info.WorkingDirectory = plugin.Dir;
+            info.UseShellExecute = false;
+            info.EnvironmentVariables["MONO_EVENTLOG_TYPE"] = "local:" + Path.Combine(plugin.Dir, "eventlog");
+            Process service = Process.Start(info);
+            for (int i = 0; i < 150 && !plugin.Log.Contains("Could not logon"); i++) Thread.Sleep(100);
+            Process.Start("kill", service.Id.ToString()).WaitForExit();
+            Assert.True(service.WaitForExit(30000));
+            Assert.Contains("Could not logon to Elvetia: Invalid elvetia GUID", plugin.Log);
         }
     }
 
