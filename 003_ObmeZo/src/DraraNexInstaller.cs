@@ -88,9 +88,10 @@ namespace ObmeZo
 		
 		private static void _serviceHelper(bool start)
 		{
+			ServiceController sc = null;
 			try
 			{
-				ServiceController sc = new ServiceController("ObmeZo Service");
+				sc = new ServiceController("ObmeZo Service");
 				if (start)
 				{
 					if (sc.Status == ServiceControllerStatus.Running ||
@@ -123,6 +124,10 @@ namespace ObmeZo
 			{
 				Console.WriteLine(e.Message);
 			}
+			finally
+			{
+				if (sc != null) sc.Dispose();
+			}
 		}
 		
 		public static bool ServiceStopped()
@@ -130,9 +135,9 @@ namespace ObmeZo
 			bool stopped = true;
 			try
 			{
-				ServiceController sc = new ServiceController("ObmeZo Service");
-				stopped = sc.Status == ServiceControllerStatus.Stopped ||
-						  sc.Status == ServiceControllerStatus.StopPending;
+				using (ServiceController sc = new ServiceController("ObmeZo Service"))
+					stopped = sc.Status == ServiceControllerStatus.Stopped ||
+							  sc.Status == ServiceControllerStatus.StopPending;
 			}
 			catch {}
 			return stopped;
