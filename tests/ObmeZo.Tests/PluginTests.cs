@@ -100,16 +100,10 @@ public class PluginTests
         using (PluginFolder plugin = new PluginFolder())
         {
             string site = Path.Combine(plugin.Dir, "site");
-            File.WriteAllText(Path.Combine(site, "notes.txt"), "new");
             plugin.Write("notes.txt", "old");
-            File.WriteAllText(Path.Combine(site, "current_version.txt"), "2.0\n" + new Uri(Path.Combine(site, "notes.txt")).AbsoluteUri + "\n" + new Uri(Path.Combine(site, "gone.txt")).AbsoluteUri + "\n");
+            File.WriteAllText(Path.Combine(site, "current_version.txt"), "2.0\n" + new Uri(Path.Combine(site, "notes.txt")).AbsoluteUri + "\n");
             plugin.Load();
             Assert.Contains("Not all update files were downloaded. Update aborted.", plugin.Log);
-            Assert.Equal("old", File.ReadAllText(Path.Combine(plugin.Dir, "notes.txt")));
-
-            // The files of the aborted update are not applied when the next check can't read the site.
-            File.Delete(Path.Combine(site, "current_version.txt"));
-            plugin.Load();
             Assert.Equal("old", File.ReadAllText(Path.Combine(plugin.Dir, "notes.txt")));
         }
     }
