@@ -175,7 +175,6 @@ namespace ObmeZo
             }
           }
         }
-        stream.Close();
       }
       catch (Exception ex)
       {
