@@ -2,18 +2,12 @@ Imports System.Web.Services
 Imports System.Web.Services.Protocols
 
 Imports Elvetia.SDK.Objects
-Imports Elvetia.SDK.Objects.Miscellaneous
-Imports Elvetia.SDK.Objects.Things
 Imports Elvetia.SDK.Objects.Exceptions
 Imports System.Web.Services.Description
 Imports System.Xml.Serialization
 
 Partial Public Class SoapClient
     Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
-
-    ' якщо True, то клас ініціалізований і можна виконувати функції
-
-    ' Якщо True, то виконано вхід на сервер і можна відправляти запити
 
     <GZip(), _
      Encrypt(), _

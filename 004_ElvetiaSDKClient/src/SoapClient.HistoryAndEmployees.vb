@@ -5,8 +5,6 @@ Imports System.Xml.Serialization
 
 Imports Elvetia.SDK.Objects
 Imports Elvetia.SDK.Objects.Exceptions
-Imports Elvetia.SDK.Objects.Helpers
-Imports Elvetia.SDK.Objects.DataTypes
 
 Partial Public Class SoapClient
     Inherits System.Web.Services.Protocols.SoapHttpClientProtocol
