@@ -54,7 +54,7 @@ End Class
 
         Private m_stream As Stream
         Private inMemoryStream As MemoryStream
-        Private [ON] As Boolean
+        Private m_enabled As Boolean
 
         Public Sub New()
         End Sub
@@ -65,7 +65,7 @@ End Class
         ''' from it.
         ''' </summary>
         Public Overrides Function ChainStream(ByVal stream As Stream) As Stream
-            If (Not [ON]) Then Return stream
+            If (Not m_enabled) Then Return stream
             Me.m_stream = stream
             Me.inMemoryStream = New MemoryStream
             Return Me.inMemoryStream
@@ -91,12 +91,12 @@ End Class
         End Function
 
         Public Overrides Sub Initialize(ByVal initializer As Object)
-            [ON] = CBool(initializer)
+            m_enabled = CBool(initializer)
         End Sub
 
         Public Overrides Sub ProcessMessage(ByVal message As SoapMessage)
             ' When off, ChainStream kept no streams, so none of the steps below may run.
-            If (Not [ON]) Then Return
+            If (Not m_enabled) Then Return
 
             Select Case message.Stage
                 Case SoapMessageStage.BeforeSerialize
@@ -105,12 +105,12 @@ End Class
 
                 Case SoapMessageStage.AfterSerialize
                     ' Compress the SOAP Stream to the NetworkStream.
-                    ZipMessage((message))
+                    ZipMessage(message)
                     Return
 
                 Case SoapMessageStage.BeforeDeserialize
                     ' Decompress the NetworkStream to the SOAP Stream.
-                    UnZipMessage((message))
+                    UnZipMessage(message)
                     Return
 
                 Case SoapMessageStage.AfterDeserialize
@@ -136,8 +136,8 @@ End Class
 
                 ' Reposition the stream to beginning for transport.
                 Try
-                    If (CType(Me.m_stream, Stream).CanSeek) Then
-                        CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
+                    If (Me.m_stream.CanSeek) Then
+                        Me.m_stream.Seek(0, SeekOrigin.Begin)
                     End If
                 Catch ex As Exception
 
@@ -171,7 +171,7 @@ End Class
 
                     ' Keeps room for a full 100-byte read at offset inflI: after the first 100
                     ' bytes, 101 < 200, so the array grows to 201.
-                    If (CType(bytInflate, Array).Length < (inflI + 100)) Then
+                    If (bytInflate.Length < (inflI + 100)) Then
                         ReDim Preserve bytInflate(inflI + 100)
                     End If
                 End While
@@ -179,21 +179,21 @@ End Class
                 comStream.Flush()
                 comStream.Close()
 
-                If (CType(Me.m_stream, Stream).CanSeek) Then
-                    CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
+                If (Me.m_stream.CanSeek) Then
+                    Me.m_stream.Seek(0, SeekOrigin.Begin)
                 End If
                 Me.inMemoryStream.Write(bytInflate, 0, inflI)
                 Me.inMemoryStream.Flush()
                 ' Rewound so the deserializer reads from the start.
                 Me.inMemoryStream.Position = 0
             Catch ex As Exception When TypeOf ex Is System.IO.InvalidDataException OrElse TypeOf ex Is System.IO.IOException
-                If (CType(Me.m_stream, Stream).CanSeek) Then
-                    CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
+                If (Me.m_stream.CanSeek) Then
+                    Me.m_stream.Seek(0, SeekOrigin.Begin)
                 End If
                 Dim reader As StreamReader = New StreamReader(Me.m_stream)
                 Dim xml As String = reader.ReadToEnd
-                If (CType(Me.m_stream, Stream).CanSeek) Then
-                    CType(Me.m_stream, Stream).Seek(0, SeekOrigin.Begin)
+                If (Me.m_stream.CanSeek) Then
+                    Me.m_stream.Seek(0, SeekOrigin.Begin)
                 End If
                 reader.Close()
                 Dim xmlBytes() As Byte = System.Text.Encoding.UTF8.GetBytes(xml)

@@ -42,7 +42,7 @@ Public Class EncryptExtension
     Dim key As Byte()
     Dim iv As Byte()
 
-    Dim invalidBytes As Byte() = New Byte(15) {32, 32, 32, 32, 32, 32, 32, 32,
+    Dim paddingBytes As Byte() = New Byte(15) {32, 32, 32, 32, 32, 32, 32, 32,
                                                32, 32, 32, 32, 32, 32, 32, 32}
 
     Dim cryptoSvcProv As SymmetricAlgorithm
@@ -109,16 +109,16 @@ Public Class EncryptExtension
         Dim bytes() As Byte
         Dim str As String
         Try
-            Dim DecTransStream As New MemoryStream
-            Dim CryptoTransform As CryptoStream
-            CryptoTransform = New CryptoStream(DecTransStream, cryptoSvcProv.CreateEncryptor(), CryptoStreamMode.Write)
-            CryptoTransform.Write(newStream.GetBuffer(), 0, CInt(newStream.Length))
+            Dim encryptedStream As New MemoryStream
+            Dim encryptingStream As CryptoStream
+            encryptingStream = New CryptoStream(encryptedStream, cryptoSvcProv.CreateEncryptor(), CryptoStreamMode.Write)
+            encryptingStream.Write(newStream.GetBuffer(), 0, CInt(newStream.Length))
             Dim remainingBytes As Integer = CInt(newStream.Length Mod CDec(cryptoSvcProv.BlockSize / 8))
             If (remainingBytes > 0) Then
-                CryptoTransform.Write(invalidBytes, 0, CInt(cryptoSvcProv.BlockSize / 8) - remainingBytes)
+                encryptingStream.Write(paddingBytes, 0, CInt(cryptoSvcProv.BlockSize / 8) - remainingBytes)
             End If
-            CryptoTransform.FlushFinalBlock()
-            CryptoTransform.Flush()
+            encryptingStream.FlushFinalBlock()
+            encryptingStream.Flush()
 
             str = StringCipher.Encrypt(Convert.ToBase64String(cryptoSvcProv.Key))
             bytes = Encoding.UTF8.GetBytes(str + "||%%")
@@ -128,12 +128,12 @@ Public Class EncryptExtension
             bytes = Encoding.UTF8.GetBytes(str + "||%%")
             oldStream.Write(bytes, 0, bytes.Length)
 
-            str = Convert.ToBase64String(DecTransStream.GetBuffer(), 0, CInt(DecTransStream.Length))
+            str = Convert.ToBase64String(encryptedStream.GetBuffer(), 0, CInt(encryptedStream.Length))
             bytes = Encoding.UTF8.GetBytes(str)
             oldStream.Write(bytes, 0, bytes.Length)
             oldStream.Flush()
-            CryptoTransform.Close()
-            DecTransStream.Close()
+            encryptingStream.Close()
+            encryptedStream.Close()
             Try
                 oldStream.Position = 0
             Catch ex As Exception
