@@ -43,19 +43,19 @@
         End If
     End Function
 
-    Private Sub WriteStreamToFile(ByVal stream As String, ByVal file As String)
+    Private Sub WriteTextToFile(ByVal text As String, ByVal file As String)
         Dim fileStream As New System.IO.FileStream(file, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite)
         Dim writer As New System.IO.StreamWriter(fileStream)
-        writer.Write(stream)
+        writer.Write(text)
         writer.Flush()
         writer.Close()
         fileStream.Close()
     End Sub
 
-    Private Function ReadFileToStream(ByVal path As String) As String
+    Private Function ReadFileToText(ByVal path As String) As String
         Dim reader As System.IO.StreamReader = System.IO.File.OpenText(path)
-        Dim stream As String = reader.ReadToEnd
+        Dim text As String = reader.ReadToEnd
         reader.Close()
-        Return stream
+        Return text
     End Function
 End Class
