@@ -213,14 +213,14 @@ namespace ObmeZo {
                 string sGcInfo;
                 string sTranHeaderInfo;
                 int iTransactionId;
-                string sObmeZoResponse;
+                string sIdList;
                 string sClients;
                 string cPostLog;
                 HttpPost mPost;
                 bool okayToProcess = true;
                 bool newData = false;
 
-                cPostLog = apiXmlHeader; ;
+                cPostLog = apiXmlHeader;
                 cPostLog += "<Action>GetGiftCertificates</Action>";
                 cPostLog += apiXmlFooter;
                 mPost = new HttpPost(iniApi, cPostLog, iniApiTimeout);
@@ -274,8 +274,8 @@ namespace ObmeZo {
                     GetGcInfoByGcNumberXml gcInfo = new GetGcInfoByGcNumberXml(sGcInfo);
                     if (gcInfo.GcExists == true) {
                         //Already exists; VERIFY ALL DATA!
-                        sObmeZoResponse = String.Format("<IDList><Ids><Id>{0}</Id></Ids></IDList>", gcInfo.HeaderId.ToString());
-                        sTranHeaderInfo = mSdk.GetTransactionHeaderInfoById(sObmeZoResponse);
+                        sIdList = String.Format("<IDList><Ids><Id>{0}</Id></Ids></IDList>", gcInfo.HeaderId.ToString());
+                        sTranHeaderInfo = mSdk.GetTransactionHeaderInfoById(sIdList);
                         GetTransactionHeaderInfoByIdXml tranInfo = new GetTransactionHeaderInfoByIdXml(sTranHeaderInfo);
                         sClients = mSdk.GetClientInfoByEmail(cPurchaserEmail);
                         GetClientInfoByEmailXml clientInfo = new GetClientInfoByEmailXml(sClients);
@@ -286,7 +286,7 @@ namespace ObmeZo {
                             lAttempts > 0)
                         {
                             TextLogger.Log(LogLevel.Warning, "The gift certificate {0} already exists in Elvetia, but matches. Updating ObmeZo records.", cGiftId);
-                            cPostLog = apiXmlHeader; ;
+                            cPostLog = apiXmlHeader;
                             cPostLog += "<Action>AddGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                             cPostLog += String.Format("<Param2>{0}</Param2>", tranInfo.TicketNumber);
@@ -295,7 +295,7 @@ namespace ObmeZo {
                         }
                         else {
                             TextLogger.Log(LogLevel.Warning, "The gift certificate {0} already exists in Elvetia. Nothing to do.", cGiftId);
-                            cPostLog = apiXmlHeader; ;
+                            cPostLog = apiXmlHeader;
                             cPostLog += "<Action>DuplicateGiftCertificate</Action>";
                             cPostLog += String.Format("<Param>{0}</Param>", cNumber);
                             cPostLog += apiXmlFooter;
@@ -450,8 +450,8 @@ namespace ObmeZo {
                         header.GiftCertificates.Add(giftCertificate);
                         try {
                             iTransactionId = mSdk.PutTransaction(header);
-                            sObmeZoResponse = String.Format("<IDList><Ids><Id>{0}</Id></Ids></IDList>", iTransactionId.ToString());
-                            sTranHeaderInfo = mSdk.GetTransactionHeaderInfoById(sObmeZoResponse);
+                            sIdList = String.Format("<IDList><Ids><Id>{0}</Id></Ids></IDList>", iTransactionId.ToString());
+                            sTranHeaderInfo = mSdk.GetTransactionHeaderInfoById(sIdList);
                             GetTransactionHeaderInfoByIdXml tranInfo = new GetTransactionHeaderInfoByIdXml(sTranHeaderInfo);
                             string cTicket = tranInfo.TicketNumber;
                             cPostLog = apiXmlHeader;
@@ -628,50 +628,50 @@ namespace ObmeZo {
             return true;
         }
 
-        private void LogIniValue(string section, string value, object field) {
-            TextLogger.Log(LogLevel.Debug, "{0}.{1}={2}", section, value, value == "Password" ? "***" : field.ToString());
+        private void LogIniValue(string section, string key, object field) {
+            TextLogger.Log(LogLevel.Debug, "{0}.{1}={2}", section, key, key == "Password" ? "***" : field.ToString());
         }
 
-        private bool ReadIniUri(IniFile ini, string section, string value, ref string field) {
-            field = ini.IniReadValue(section, value);
+        private bool ReadIniUri(IniFile ini, string section, string key, ref string field) {
+            field = ini.IniReadValue(section, key);
             if (iniApi == "" || Uri.IsWellFormedUriString(field, UriKind.Absolute) == false) {
-                TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing or invalid. Please correct the value and try again.", ini.FileName, section, value);
+                TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing or invalid. Please correct the value and try again.", ini.FileName, section, key);
                 return false;
             }
-            LogIniValue(section, value, field);
+            LogIniValue(section, key, field);
             return true;
         }
 
-        private bool ReadIniString(IniFile ini, string section, string value, ref string field) {
-            return ReadIniString(ini, section, value, ref field, null);
+        private bool ReadIniString(IniFile ini, string section, string key, ref string field) {
+            return ReadIniString(ini, section, key, ref field, null);
         }
 
-        private bool ReadIniString(IniFile ini, string section, string value, ref string field, string Default) {
-            field = ini.IniReadValue(section, value);
+        private bool ReadIniString(IniFile ini, string section, string key, ref string field, string Default) {
+            field = ini.IniReadValue(section, key);
             if (field == "" && Default == null) {
-                TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing. Please correct the value and try again.", ini.FileName, section, value);
+                TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing. Please correct the value and try again.", ini.FileName, section, key);
                 return false;
             }
             if (field == "" && Default != null) {
                 field = Default;
-                TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing. The default value of {3} will be used.", ini.FileName, section, value, field);
+                TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing. The default value of {3} will be used.", ini.FileName, section, key, field);
             }
-            LogIniValue(section, value, field);
+            LogIniValue(section, key, field);
             return true;
         }
 
-        private bool ReadIniInt(IniFile ini, string section, string value, ref int field) {
-            return ReadIniInt(ini, section, value, ref field, int.MinValue, int.MaxValue, null);
+        private bool ReadIniInt(IniFile ini, string section, string key, ref int field) {
+            return ReadIniInt(ini, section, key, ref field, int.MinValue, int.MaxValue, null);
         }
 
-        private bool ReadIniInt(IniFile ini, string section, string value, ref int field, int Default) {
-            return ReadIniInt(ini, section, value, ref field, int.MinValue, int.MaxValue, Default);
+        private bool ReadIniInt(IniFile ini, string section, string key, ref int field, int Default) {
+            return ReadIniInt(ini, section, key, ref field, int.MinValue, int.MaxValue, Default);
         }
 
-        private bool ReadIniInt(IniFile ini, string section, string value, ref int field, int min, int max, int? Default) {
+        private bool ReadIniInt(IniFile ini, string section, string key, ref int field, int min, int max, int? Default) {
             int iniInt;
             try {
-                iniInt = Convert.ToInt32(ini.IniReadValue(section, value));
+                iniInt = Convert.ToInt32(ini.IniReadValue(section, key));
                 if (iniInt < min || iniInt > max) {
                     throw new FormatException();
                 }
@@ -681,15 +681,15 @@ namespace ObmeZo {
             }
             catch {
                 if (Default == null) {
-                    TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing or invalid. Please correct the value and try again.", ini.FileName, section, value);
+                    TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing or invalid. Please correct the value and try again.", ini.FileName, section, key);
                     return false;
                 }
                 else {
                     field = (int)Default;
-                    TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing or invalid. The default value of {3} will be used.", ini.FileName, section, value, field);
+                    TextLogger.Log(LogLevel.Warning, "The {0} value {1}.{2} is missing or invalid. The default value of {3} will be used.", ini.FileName, section, key, field);
                 }
             }
-            LogIniValue(section, value, field);
+            LogIniValue(section, key, field);
             return true;
         }
         #endregion INI File Functions
