@@ -634,7 +634,7 @@ namespace ObmeZo {
 
         private bool ReadIniUri(IniFile ini, string section, string key, ref string field) {
             field = ini.IniReadValue(section, key);
-            if (iniApi == "" || Uri.IsWellFormedUriString(field, UriKind.Absolute) == false) {
+            if (field == "" || Uri.IsWellFormedUriString(field, UriKind.Absolute) == false) {
                 TextLogger.Log(LogLevel.Error, "The {0} value {1}.{2} is missing or invalid. Please correct the value and try again.", ini.FileName, section, key);
                 return false;
             }
