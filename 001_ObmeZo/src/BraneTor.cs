@@ -174,7 +174,7 @@ namespace ObmeZo {
 
         public void GiftCertificateCheck(SoapClient mSdk) {
             /*
-             * LEGEND: ObmeZo vs. Elvetia Gift Types
+             * LEGEND: ObmeZo vs. Elvetia Payment Types
              * 0 Cash
              * 1 Check
              * 2 Charge
