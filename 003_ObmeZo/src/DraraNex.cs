@@ -13,7 +13,7 @@ namespace ObmeZo
 		private bool                     _debug = false;
 		private bool					 _stopped = true;
 		private AppDomain                _ad;
-		private Thread                   _t;
+		private Thread                   _workerThread;
 
 
 		/// <summary>                                          
@@ -69,7 +69,7 @@ namespace ObmeZo
 					DraraNex myService = new DraraNex();
 					myService._debug = true;
 					myService.OnStart(null);
-					myService._t.Join();
+					myService._workerThread.Join();
 					Console.WriteLine("Execution ended. Press [Enter] key...");
 					Console.ReadLine();
 				}
@@ -83,8 +83,8 @@ namespace ObmeZo
 		protected override void OnStart(string[] args)
 		{
 			Stopped = false;
-			_t = new Thread(new ThreadStart(Start));
-			_t.Start();
+			_workerThread = new Thread(new ThreadStart(Start));
+			_workerThread.Start();
 		}
 
 		protected override void OnStop()
@@ -109,8 +109,8 @@ namespace ObmeZo
 				}
 				Thread.Sleep(250);
 			}
-			_t.Abort();
-			_t.Join(new TimeSpan(0, 0, 30));
+			_workerThread.Abort();
+			_workerThread.Join(new TimeSpan(0, 0, 30));
 		}
 		
 		private bool Stopped
