@@ -19,20 +19,20 @@ Public Class Product
     Public Const EventsId As String = "6D2EFA77-35BC-4c5d-B6C1-40EC1BC2C2D5"
 
     ''' <summary>
-    ''' String fields start as Cnst.Blank rather than Nothing, so a product that was never loaded
+    ''' String fields start as String.Empty rather than Nothing, so a product that was never loaded
     ''' still returns a string from its getters. Date fields start at the Date default, and numeric
     ''' fields start at zero.
     ''' </summary>
-    Protected productCodeValue As String = Cnst.Blank
-    Protected distributorCodeValue As String = Cnst.Blank
+    Protected productCodeValue As String = String.Empty
+    Protected distributorCodeValue As String = String.Empty
     Protected productTypeValue As Enums.ProductType
     Protected productClassIdValue As Integer
-    Protected upcCodeValue As String = Cnst.Blank
+    Protected upcCodeValue As String = String.Empty
     Protected isMultiProductPackageValue As Boolean
     Protected manufacturerIdValue As Integer
     Protected distributorIdValue As Integer
-    Protected descriptionValue As String = Cnst.Blank
-    Protected sizeValue As String = Cnst.Blank
+    Protected descriptionValue As String = String.Empty
+    Protected sizeValue As String = String.Empty
     Protected wholeSalePriceValue As Decimal
     Protected retailPriceValue As Decimal
     Protected employeeCostValue As Decimal
@@ -45,7 +45,7 @@ Public Class Product
     Protected lastReceivedDateValue As Date
     Protected lastCountDateValue As Date
     Protected lastSaleDateValue As Date
-    Protected notesValue As String = Cnst.Blank
+    Protected notesValue As String = String.Empty
     Protected showNotesValue As Boolean
     Protected isOnSaleValue As Boolean
     Protected onSalePriceValue As Decimal
@@ -59,9 +59,9 @@ Public Class Product
     Protected preLabaledFlagValue As Boolean
     Protected hasCommissionOverrideValue As Boolean
     Protected commissionOverrideAmountValue As Decimal
-    Protected commissionOverrideTypeValue As String = Cnst.Blank
+    Protected commissionOverrideTypeValue As String = String.Empty
     Protected spiffAmountValue As Decimal
-    Protected spiffTypeValue As String = Cnst.Blank
+    Protected spiffTypeValue As String = String.Empty
     Protected spiffStartDateValue As Date
     Protected spiffEndDateValue As Date
     Protected quantityInCaseValue As Integer
