@@ -1,5 +1,5 @@
-Imports Elvetia.SDK.Exceptions
-Imports Elvetia.SDK.Enums
+Imports Elvetia.SDK.Objects.Exceptions
+Imports Elvetia.SDK.Objects.Enums
 Imports System.ComponentModel
 ''' ------------------------------------------------------------------------------------------------
 ''' This object represents the client discounts.

@@ -1,7 +1,7 @@
 Option Strict On
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
-Imports Elvetia.SDK.Exceptions
+Imports Elvetia.SDK.Objects.Exceptions
 Imports Elvetia.SDK.Connection
 
 #Region "================================ PayMent Class Definition ================================"
