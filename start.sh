@@ -8,5 +8,5 @@ export MONO_IOMAP=all
 mono stubs/StandIns/bin/Debug/net48/StandIns.exe "$@" > stubs.log 2>&1 &
 trap "kill $!" EXIT
 sleep 1
-cd 003_ObmeZo/src/bin/Debug/net48
+cd src/ObmeZo/bin/Debug/net48
 mono ObmeZo.exe debug
